@@ -652,9 +652,11 @@ Skip11:
 		
 		' With no ImageName, only the files are produced and the preview is left unchanged.
 		If ImageName <> "" Then
-			Cache(ImageName, "Add", "", "")
 			Dim Tempdds As System.Drawing.Bitmap = DevIL.DevIL.LoadBitmap(Constants.AppPath & "\Image.dds")
 			PictureBox1.Image = Tempdds
+			' Added after the preview is set, so the error picture that Cache shows for an
+			' unreadable Image.dds is what stays.
+			Cache(ImageName, "Add", "", "")
 		End If
 	End Sub
 End Class

@@ -292,11 +292,11 @@ LoopStart:
 
         FileOpen(1, AppPath & "\" & DatFileName, OpenMode.Binary, OpenAccess.ReadWrite)
         ' Positions are 1-based, so bytes 7 to 9 here are file offsets 6 to 8 of the dat file.
-        FileGet(1, MyByte, 7.0#)
+        FileGet(1, MyByte, 7)
         Dim MyByte2 As Byte
-        FileGet(1, MyByte2, 8.0#)
+        FileGet(1, MyByte2, 8)
         Dim MyByte3 As Byte
-        FileGet(1, MyByte3, 9.0#)
+        FileGet(1, MyByte3, 9)
         Dim ByteStr1 As String = Hex(MyByte)
         Dim ByteStr2 As String = Hex(MyByte2)
         Dim ByteStr3 As String = Hex(MyByte3)
