@@ -60,9 +60,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                 If Full.Length > System.IO.Path.GetPathRoot(Full).Length Then
                     Full = Full.TrimEnd(System.IO.Path.DirectorySeparatorChar)
                 End If
-                If Not Directory.Exists(Full) Then
-                    Throw New DirectoryNotFoundException("Path not found: " & Value)
-                End If
                 Dim Ancestors As New List(Of String)
                 Dim Folder As New DirectoryInfo(Full)
                 Do Until Folder Is Nothing
@@ -71,7 +68,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                 Loop
                 Dim Children As String() = Directory.GetDirectories(Full)
                 Array.Sort(Children)
-                m_Path = Ancestors(Ancestors.Count - 1)
+                m_Path = Full
                 m_Paths.Clear()
                 Items.Clear()
                 For Each Entry As String In Ancestors

@@ -11,8 +11,10 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub StartOpensTheDownloadsFolderOfOptions()
+    Public Sub StartDeletesImgFilesAndOpensTheDownloadsFolderOfOptions()
         Dim Folder As String = NewFolder()
+        Dim Leftover As String = Path.Combine(AppPath, "leftover.img")
+        File.WriteAllText(Leftover, "")
         Run(Folder & vbCrLf & "1" & vbCrLf & "/thumbnails" & vbCrLf,
             Sub(Main)
                 Assert.Equal(Folder, Main.DirListBox1.Path)
@@ -20,6 +22,7 @@ Public Class StartTests
                 Assert.Equal("/thumbnails", Main.txtThumbDir.Text)
                 Assert.False(Main.GroupBox1.Visible)
             End Sub)
+        Assert.False(File.Exists(Leftover))
         Assert.Empty(Messages)
     End Sub
 
