@@ -1,8 +1,5 @@
 ' Stand-in for the DevIL .NET wrapper, which no registry serves: the two members the program calls,
 ' handed to the DevIL library itself (libIL.so.1, from Debian's libdevil1c2).
-Imports System.Drawing
-Imports System.Drawing.Imaging
-Imports System.IO
 
 Namespace DevIL
 

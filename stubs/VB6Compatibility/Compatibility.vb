@@ -1,8 +1,5 @@
 ' Stand-in for the VB6 compatibility library (Microsoft.VisualBasic.Compatibility), which is not to
 ' be had here: only the drive list, the folder list and GetPath that the program uses.
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Windows.Forms
 
 Namespace Microsoft.VisualBasic.Compatibility.VB6
 

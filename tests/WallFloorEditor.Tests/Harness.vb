@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.ExceptionServices
-Imports System.Threading
-
 ' The form shares file numbers and the program's folder, so the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -48,7 +44,7 @@ Friend Module Harness
                 Dim Starter As New System.Windows.Forms.Timer With {.Interval = 50}
                 AddHandler Answerer.Tick,
                     Sub()
-                        If MessageBox() IsNot Nothing Then AnswerBox(MessageBox())
+                        If OpenMessageBox() IsNot Nothing Then AnswerBox(OpenMessageBox())
                     End Sub
                 AddHandler Starter.Tick,
                     Sub()
@@ -81,7 +77,7 @@ Friend Module Harness
         End If
     End Sub
 
-    Private Function MessageBox() As Form
+    Private Function OpenMessageBox() As Form
         Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(Open) Open.GetType().Name = "MessageBoxForm")
     End Function
 

@@ -1,6 +1,3 @@
-Imports System.Drawing
-Imports System.Text
-
 ''' <summary>Loading, saving and making the cache (jobs 5, 6 and 9), and the rules they rest on.</summary>
 Public Class PackageTests
 

@@ -1,5 +1,3 @@
-Imports System.Text
-
 ''' <summary>One resource of a test package.</summary>
 Friend Class Resource
     Public Type As UInteger
