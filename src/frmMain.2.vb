@@ -530,11 +530,11 @@ ErrHandler:
                     '************************************ STR Files (/w  LINE)*****************************************
                     FileCopy(AppPath & "\Templates\WTFSTRHeader.dat", AppPath & "\" & DatFileString)
                     UpdateSTRResource(DatFileString, txtName.Text, txtDesc.Text, txtPrice.Text)
-                    ' The digit just before ".dat" is the 1-based resource number written by
-                    ' DumpResourceData, e.g. "...ResourceData3.dat" gives 3 and list index 2. Only
-                    ' numbers 1 to 9 map correctly, since a single character is taken.
-                    TempStr = Strings.Right(DatFileString, 5)
-                    TempStr = Strings.Left(TempStr, 1)
+                    ' The number between "ResourceData" and ".dat" is the 1-based resource number
+                    ' written by DumpResourceData, e.g. "...ResourceData12.dat" gives 12 and list
+                    ' index 11.
+                    TempStr = Strings.Mid(DatFileString, InStr(DatFileString, "ResourceData") + 12)
+                    TempStr = Strings.Left(TempStr, Len(TempStr) - 4)
                     TempNumb = CLng(TempStr)
                     TotalDatSize = FileLen(AppPath & "\" & DatFileString)
                     Temp2 = Hex(TotalDatSize)
@@ -549,8 +549,8 @@ ErrHandler:
                 ElseIf InStr(DatFileString, "25E9A8CC") >= 1 Then
                     '************************************ XOBJ Files (Model) *******************************************
                     UpdateXOBJResource(DatFileString)
-                    TempStr = Strings.Right(DatFileString, 5)
-                    TempStr = Strings.Left(TempStr, 1)
+                    TempStr = Strings.Mid(DatFileString, InStr(DatFileString, "ResourceData") + 12)
+                    TempStr = Strings.Left(TempStr, Len(TempStr) - 4)
                     TempNumb = CLng(TempStr)
                     TotalDatSize = FileLen(AppPath & "\" & DatFileString)
                     Temp2 = Hex(TotalDatSize)
@@ -562,8 +562,8 @@ ErrHandler:
                     Offset = Offset + TotalDatSize
                 ElseIf InStr(DatFileString, "7EDBCA4D") >= 1 Then
                     UpdateXOBJResource(DatFileString)
-                    TempStr = Strings.Right(DatFileString, 5)
-                    TempStr = Strings.Left(TempStr, 1)
+                    TempStr = Strings.Mid(DatFileString, InStr(DatFileString, "ResourceData") + 12)
+                    TempStr = Strings.Left(TempStr, Len(TempStr) - 4)
                     TempNumb = CLng(TempStr)
                     TotalDatSize = FileLen(AppPath & "\" & DatFileString)
                     Temp2 = Hex(TotalDatSize)
@@ -574,8 +574,8 @@ ErrHandler:
                     lstOffset.Items.Item(TempNumb - 1) = TempStr
                     Offset = Offset + TotalDatSize
                 ElseIf InStr(DatFileString, "78695949") >= 1 Then
-                    TempStr = Strings.Right(DatFileString, 5)
-                    TempStr = Strings.Left(TempStr, 1)
+                    TempStr = Strings.Mid(DatFileString, InStr(DatFileString, "ResourceData") + 12)
+                    TempStr = Strings.Left(TempStr, Len(TempStr) - 4)
                     TempNumb = CLng(TempStr)
                     TotalDatSize = FileLen(AppPath & "\" & DatFileString)
                     Temp2 = Hex(TotalDatSize)
@@ -587,8 +587,8 @@ ErrHandler:
                     Offset = Offset + TotalDatSize
                     '******************************************DXT *(Textures)******************************************
                 ElseIf InStr(DatFileString, "6C274A1C") >= 1 Then
-                    TempStr = Strings.Right(DatFileString, 5)
-                    TempStr = Strings.Left(TempStr, 1)
+                    TempStr = Strings.Mid(DatFileString, InStr(DatFileString, "ResourceData") + 12)
+                    TempStr = Strings.Left(TempStr, Len(TempStr) - 4)
                     TempNumb = CLng(TempStr)
                     TotalDatSize = FileLen(AppPath & "\" & DatFileString)
                     Temp2 = Hex(TotalDatSize)
@@ -615,8 +615,8 @@ ErrHandler:
                 ' Only texture files (type 6C274A1C) get compression entries. i is their running
                 ' count, independent of their resource numbers.
                 If Strings.Left(DatFileString, 8) = "6C274A1C" Then
-                    TempStr = Strings.Right(DatFileString, 5)
-                    TempStr = Strings.Left(TempStr, 1)
+                    TempStr = Strings.Mid(DatFileString, InStr(DatFileString, "ResourceData") + 12)
+                    TempStr = Strings.Left(TempStr, Len(TempStr) - 4)
                     TempNumb = CLng(TempStr)
                     MakeWTFCompressionIndex(TempNumb - 1, DatFileString, i)
                     i = i + 1

@@ -400,8 +400,9 @@ Partial Friend Class frmMain
 	
     Function CombineWTFDats() As Object
         ' A binary open does not shorten an existing file, so deleting the package first keeps
-        ' bytes from a longer earlier package from remaining past the new end.
-        Kill(txtPackagePath.Text)
+        ' bytes from a longer earlier package from remaining past the new end. A package that is
+        ' gone already is simply written anew.
+        If File.Exists(txtPackagePath.Text) Then Kill(txtPackagePath.Text)
         FileOpen(1, txtPackagePath.Text, OpenMode.Binary)
         FileOpen(2, AppPath & "\Header.dat", OpenMode.Binary)
 		
@@ -441,10 +442,10 @@ Partial Friend Class frmMain
 			
             Do Until TotalQty = End_Renamed
                 If InStr(lstDatFileNames.Items.Item(CInt(TotalQty)), DLetter) >= 1 Then
-                    ' The last five characters must equal the one-based entry number followed by
-                    ' ".dat", so the third resource looks for a name ending in "3.dat". Only the
-                    ' first such name is copied.
-                    If StrComp(VB.Right(lstDatFileNames.Items.Item(CInt(TotalQty)), 5), (Lp + 1) & ".dat") = 0 Then
+                    ' The name must end in "ResourceData", the one-based entry number and ".dat",
+                    ' so the third resource looks for a name ending in "ResourceData3.dat", which
+                    ' "ResourceData13.dat" does not. Only the first such name is copied.
+                    If StrComp(VB.Right(lstDatFileNames.Items.Item(CInt(TotalQty)), Len("ResourceData" & (Lp + 1) & ".dat")), "ResourceData" & (Lp + 1) & ".dat") = 0 Then
                         FileX = AppPath & "\" & lstDatFileNames.Items.Item(CInt(TotalQty))
                         LenOfFile = FileLen(FileX)
                         LenOfFile = LenOfFile + 1
@@ -538,7 +539,7 @@ Partial Friend Class frmMain
 
         ' The handler is set only after the deletions, so a failed deletion is not routed to
         ' noFile. From here on, a missing file or fewer than three lines shows the message and
-        ' opens the options panel.
+        ' opens the options panel, with Options.txt closed again so that OK can rewrite it.
         On Error GoTo noFile
         FileOpen(1, AppPath & "\Options.txt", OpenMode.Input)
         Dim tempvar As String
@@ -558,6 +559,7 @@ Partial Friend Class frmMain
         DirListBox1.Path = txtDownloadsDir.Text
         Exit Sub
 noFile:
+        FileClose(1)
         MsgBox(Language.NoConfig, MsgBoxStyle.Critical, Language.GenericError)
         GroupBox1.Visible = True
     End Sub

@@ -36,8 +36,8 @@ ANOTHER:
             GoTo DeCompressionDone
         End If
         If InStr(lstDatFileNames.Items(DatFilePos), strCheck) >= 1 Then
-            FileOpen(1, lstDatFileNames.Items(DatFilePos), OpenMode.Binary)
-            TempHigh = FileLen(lstDatFileNames.Items(DatFilePos))
+            FileOpen(1, AppPath & "\" & lstDatFileNames.Items(DatFilePos), OpenMode.Binary)
+            TempHigh = FileLen(AppPath & "\" & lstDatFileNames.Items(DatFilePos))
             TempCount = 1
             ' Positions are 1-based and the loop ends before position TempHigh, so the file's last
             ' byte is never read. Each byte 10 closes one line, and every other byte, including
@@ -65,8 +65,8 @@ ANOTHER:
         End If
 
         If InStr(lstDatFileNames.Items(DatFilePos), "7EDBCA4D") >= 1 Then
-            FileOpen(1, lstDatFileNames.Items(DatFilePos), OpenMode.Binary)
-            TempHigh = FileLen(lstDatFileNames.Items(DatFilePos))
+            FileOpen(1, AppPath & "\" & lstDatFileNames.Items(DatFilePos), OpenMode.Binary)
+            TempHigh = FileLen(AppPath & "\" & lstDatFileNames.Items(DatFilePos))
             TempCount = 1
             Do Until TempCount = TempHigh
                 FileGet(1, X, TempCount)
@@ -132,10 +132,9 @@ DeCompressionDone:
                     txtDesc.Text = TempStr
                     TempForward2 = TempForward2 + 1
 
-                    ' This loop only ends on a line that is exactly the closing tag. When a later
-                    ' line carries text before its closing tag, stripping the tag leaves TempCheck
-                    ' unequal to it, so appending goes on. The filename and guid checks below stop
-                    ' it at the next known field and skip that line.
+                    ' The loop ends on the line that closes the description, whether that line is
+                    ' the closing tag alone or text before it. The filename and guid checks below
+                    ' also stop it at the next known field and skip that line.
                     Do Until TempCheck = Chr(60) & Chr(47) & "AnyString>"
                         TempCheck = lstXOBJ.Items(TempForward2)
                         If InStr(TempCheck, "<AnyString key=""filename""") >= 1 Then
@@ -154,6 +153,7 @@ DeCompressionDone:
                             RemoveAmpStuff(txtDesc.Text)
                             txtDesc.Text = TempStr
                             TempForward2 = TempForward2 + 1
+                            Exit Do
                         Else
                             txtDesc.Text = txtDesc.Text & vbCrLf & TempCheck
 
@@ -689,9 +689,10 @@ CacheError:
 
     Private Sub cmdFindThumbDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
 Handles cmdFindThumbDir.Click
-        ' The dialog result is not checked, so Cancel copies whatever SelectedPath already held.
-        FolderBrowserDialog1.ShowDialog()
-        txtThumbDir.Text = FolderBrowserDialog1.SelectedPath
+        ' Cancel leaves the field as it was.
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
+            txtThumbDir.Text = FolderBrowserDialog1.SelectedPath
+        End If
     End Sub
 
 

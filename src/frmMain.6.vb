@@ -7,8 +7,9 @@ Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 
     Private Sub cmdFindDownloadsDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFindDownloadsDir.Click
-        FolderBrowserDialog1.ShowDialog()
-        txtDownloadsDir.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
+            txtDownloadsDir.Text = FolderBrowserDialog1.SelectedPath
+        End If
 	End Sub
 
 	''' <summary>
@@ -147,12 +148,13 @@ Partial Friend Class frmMain
         TotalSize = lstXOBJ.Items.Count
         CurrPos = 0
 
-        ' AddAmpStuff also returns its result through TempStr, so each result is copied back
-        ' before TempStr is reused below.
+        ' AddAmpStuff also returns its result through TempStr, so each result is copied out
+        ' before TempStr is reused below. The fields keep the plain text, for the STR# resource
+        ' and for the next save.
         AddAmpStuff(txtName.Text)
-        txtName.Text = TempStr
+        Dim NameStr As String = TempStr
         AddAmpStuff(txtDesc.Text)
-        txtDesc.Text = TempStr
+        Dim DescStr As String = TempStr
 LoopStart:
         Do Until CurrPos = TotalSize
             XOBJstr = CStr(lstXOBJ.Items.Item(CurrPos))
@@ -161,7 +163,7 @@ LoopStart:
                 lstXOBJ.Items.Item(CurrPos) = TempStr
                 CurrPos = CurrPos + 1
             ElseIf InStr(XOBJstr, "<AnyString key=" & Chr(34) & "description" & Chr(34)) >= 1 Then
-                TempStr = "  <AnyString key=" & Chr(34) & "description" & Chr(34) & " type=" & Chr(34) & "0x0b8bea18" & Chr(34) & ">" & txtDesc.Text & "</AnyString>"
+                TempStr = "  <AnyString key=" & Chr(34) & "description" & Chr(34) & " type=" & Chr(34) & "0x0b8bea18" & Chr(34) & ">" & DescStr & "</AnyString>"
                 lstXOBJ.Items.Item(CurrPos) = TempStr
                 'Remove multiline ones
                 Do
@@ -182,7 +184,7 @@ LoopStart:
                 ' removed.
                 GoTo LoopStart
             ElseIf InStr(XOBJstr, "<AnyString key=" & Chr(34) & "name" & Chr(34)) >= 1 Then
-                TempStr = "  <AnyString key=" & Chr(34) & "name" & Chr(34) & " type=" & Chr(34) & "0x0b8bea18" & Chr(34) & ">" & txtName.Text & "</AnyString>"
+                TempStr = "  <AnyString key=" & Chr(34) & "name" & Chr(34) & " type=" & Chr(34) & "0x0b8bea18" & Chr(34) & ">" & NameStr & "</AnyString>"
                 lstXOBJ.Items.Item(CurrPos) = TempStr
                 CurrPos = CurrPos + 1
             ElseIf InStr(XOBJstr, "<AnyString key=" & Chr(34) & "subsort" & Chr(34)) >= 1 Then

@@ -172,17 +172,20 @@ Partial Friend Class frmMain
                         txtName.Text = Variables.TempStr
                         ' On a clash the 1-based list position is appended; for example, the third
                         ' package named "Brick Wall" when "Brick Wall.package" exists becomes
-                        ' "Brick Wall-3.package".
+                        ' "Brick Wall-3.package". When that name is taken too, the package keeps
+                        ' its own.
                         If File.Exists(DirListBox1.Path & "\" & txtName.Text & ".package") = True Then
                             ' Don't deal with file already exists errors; just cop-out and create a unique
                             ' file name since all info is contained within the package itself so what does
                             ' it matter what it is called as long as it is unique!
-                            File.Move(txtPackagePath.Text, DirListBox1.Path & "\" & txtName.Text & "-" & CStr(Counter) & ".package")
-                            ' The thumbnail is named after the package file plus ".jpg", so it is
-                            ' renamed together with the package, using the old list entry before
-                            ' that entry is overwritten.
-                            Cache(lstRecursive.Items(Counter - 1) & ".jpg", "Rename", txtName.Text & "-" & CStr(Counter) & ".package.jpg", "")
-                            lstRecursive.Items(Counter - 1) = txtName.Text & "-" & CStr(Counter) & ".package"
+                            If File.Exists(DirListBox1.Path & "\" & txtName.Text & "-" & CStr(Counter) & ".package") = False Then
+                                File.Move(txtPackagePath.Text, DirListBox1.Path & "\" & txtName.Text & "-" & CStr(Counter) & ".package")
+                                ' The thumbnail is named after the package file plus ".jpg", so it is
+                                ' renamed together with the package, using the old list entry before
+                                ' that entry is overwritten.
+                                Cache(lstRecursive.Items(Counter - 1) & ".jpg", "Rename", txtName.Text & "-" & CStr(Counter) & ".package.jpg", "")
+                                lstRecursive.Items(Counter - 1) = txtName.Text & "-" & CStr(Counter) & ".package"
+                            End If
                         Else
                             File.Move(txtPackagePath.Text, DirListBox1.Path & "\" & txtName.Text & ".package")
                             Cache(lstRecursive.Items(Counter - 1) & ".jpg", "Rename", txtName.Text & ".package.jpg", "")
@@ -271,10 +274,11 @@ Error1:
     End Sub
     
     Function RemoveAmpStuff(ByVal StringToChange As String)
-        ' Writes its result to Variables.TempStr instead of returning it.
-        StringToChange = StringToChange.Replace("&amp;", "&")
+        ' Writes its result to Variables.TempStr instead of returning it. "&amp;" is undone last,
+        ' so an escaped "&quot;" comes back as that text and not as a quote.
         StringToChange = StringToChange.Replace("&quot;", """")
         StringToChange = StringToChange.Replace("&apos;", "'")
+        StringToChange = StringToChange.Replace("&amp;", "&")
         Variables.TempStr = StringToChange
     End Function
 

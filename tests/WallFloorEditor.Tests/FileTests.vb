@@ -82,6 +82,13 @@ Public Class FileTests
         Item(Folder, "a.package", "wall", "Oak: Dark?")
         Item(Folder, "b.package", "floor", "Oak Dark")
         Item(Folder, "c.package", "wall", "Pine|Wood")
+        Item(Folder, "d.package", "floor", "PineWood")
+        ' Packages with no object are not listed, but hold the names that the "Oak Dark" clash
+        ' would take, so that package keeps its own.
+        Dim Taken As String() = {"Oak Dark-2.package", "Oak Dark-3.package", "Oak Dark-4.package"}
+        For Each Name As String In Taken
+            Write(Path.Combine(Folder, Name), {New Resource With {.Type = STRS, .Data = New Byte(69) {}}})
+        Next
         Dim Expected As New List(Of String)
         Run(OptionsFor(Folder),
             Sub(Main)
@@ -91,8 +98,14 @@ Public Class FileTests
                 Dim Listed As String() = Main.lstRecursive.Items.Cast(Of String)().ToArray()
                 For Position As Integer = 0 To Listed.Length - 1
                     File.WriteAllText(Cached(Listed(Position)), Listed(Position))
-                    Dim NewName As String = If(Listed(Position) = "c.package", "PineWood", "Oak Dark")
-                    Expected.Add(If(Expected.Contains(NewName & ".package"), NewName & "-" & (Position + 1), NewName) & ".package")
+                    Dim NewName As String = If({"c.package", "d.package"}.Contains(Listed(Position)), "PineWood", "Oak Dark")
+                    If Not Expected.Contains(NewName & ".package") Then
+                        Expected.Add(NewName & ".package")
+                    ElseIf NewName = "Oak Dark" Then
+                        Expected.Add(Listed(Position))
+                    Else
+                        Expected.Add(NewName & "-" & (Position + 1) & ".package")
+                    End If
                 Next
                 Answer("Yes")
                 Main.cmdBatchRename.PerformClick()
@@ -101,7 +114,7 @@ Public Class FileTests
                     Assert.Equal(Listed(Position), File.ReadAllText(Cached(Expected(Position))))
                 Next
             End Sub)
-        Assert.Equal(Expected.OrderBy(Function(Name) Name), Directory.GetFiles(Folder).Select(Function(Name) Path.GetFileName(Name)).OrderBy(Function(Name) Name))
+        Assert.Equal(Expected.Concat(Taken).OrderBy(Function(Name) Name), Directory.GetFiles(Folder).Select(Function(Name) Path.GetFileName(Name)).OrderBy(Function(Name) Name))
         Assert.Equal(3, Messages.Count)
         Assert.StartsWith("Error!: You have not selected a directory to rename files in!", Messages(0))
         Assert.Equal("Information: Renaming Complete!", Messages(2))

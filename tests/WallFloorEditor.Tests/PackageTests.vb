@@ -16,7 +16,13 @@ Public Class PackageTests
         Dim Thumbnail As String = Path.Combine(AppPath, "Cache", "wall.package.jpg")
         Run(OptionsFor(Folder),
             Sub(Main)
-                Load(Main, "wall.package")
+                ' The program may be started from another folder than its own.
+                Directory.SetCurrentDirectory(Folder)
+                Try
+                    Load(Main, "wall.package")
+                Finally
+                    Directory.SetCurrentDirectory(AppPath)
+                End Try
                 Assert.Equal("Red Brick", Main.txtName.Text)
                 Assert.Equal("A test item", Main.txtDesc.Text)
                 Assert.Equal("15", Main.txtPrice.Text)
@@ -88,8 +94,27 @@ Public Class PackageTests
                 Assert.Equal("Painted blue", Main.txtDesc.Text)
                 Assert.Equal("20", Main.txtPrice.Text)
                 Assert.True(Main.rdoBrickWall.Checked)
+                ' A package deleted meanwhile is written anew, and a name escaped for the XML is
+                ' escaped once however often it is saved, and kept plain in the STR# and the field.
+                File.Delete(Package)
+                Main.txtName.Text = "Bob's Brick"
+                Main.cmdSaveWTF.PerformClick()
+                Main.cmdSaveWTF.PerformClick()
+                Assert.Equal("Bob's Brick", Main.txtName.Text)
+                Saved = Read(Package)
+                Assert.Contains(">Bob&apos;s Brick</AnyString>", Encoding.ASCII.GetString(Saved.Single(Function(R) R.Key = XOBJ).Value))
+                Assert.StartsWith("Bob's Brick" & vbNullChar, Encoding.ASCII.GetString(Saved.Single(Function(R) R.Key = STRS).Value.Skip(69).ToArray()))
             End Sub)
-        Assert.Equal({"Success!: " & WallFloorEditor.Language.SaveSuccess}, Messages)
+        Assert.Equal(Enumerable.Repeat("Success!: " & WallFloorEditor.Language.SaveSuccess, 3), Messages)
+        ' Ten or more resources: each keeps its own data, entry 14 as well as entry 4.
+        Dim Big As String = Path.Combine(Folder, "big.package")
+        Write(Big, Enumerable.Range(1, 14).Select(Function(Number) New Resource With {.Type = If(Number = 1, XOBJ, MATD), .Instance = CUInt(Number), .Data = If(Number = 1, ObjectXml("wall", "Big", "Many", "5", "brick", ""), Encoding.ASCII.GetBytes("material number " & Number))}))
+        Run(OptionsFor(Folder),
+            Sub(Main)
+                Load(Main, "big.package")
+                Main.cmdSaveWTF.PerformClick()
+            End Sub)
+        Assert.Equal(Enumerable.Range(2, 13).Select(Function(Number) "material number " & Number), Read(Big).Skip(1).Select(Function(R) Encoding.ASCII.GetString(R.Value)))
     End Sub
 
     <Fact>
@@ -183,6 +208,8 @@ Public Class PackageTests
     Public Sub ATerrainPaintLoadsWithAMultiLineDescriptionAndEscapesUndone()
         Dim Folder As String = NewFolder()
         Item(Folder, "paint.package", "terrainPaint", "Bob&apos;s Sand", Description:="First line" & vbLf & "Second &amp; &quot;last&quot;")
+        Dim Pine As String() = Encoding.ASCII.GetString(ObjectXml("wall", "Pine", "Top" & vbLf & "Bottom", "5", "brick", "")).Split(CChar(vbLf))
+        Write(Path.Combine(Folder, "pine.package"), {New Resource With {.Type = XOBJ, .Data = Encoding.ASCII.GetBytes(String.Join(vbLf, Pine.Where(Function(Line) Not Line.Contains("filename") AndAlso Not Line.Contains("guid"))))}})
         Run(OptionsFor(Folder),
             Sub(Main)
                 Load(Main, "paint.package")
@@ -193,6 +220,11 @@ Public Class PackageTests
                 Assert.False(Main.txtPrice.Enabled)
                 Assert.Equal(New Size(256, 256), Main.PictureBox1.Image.Size)
                 Assert.True(Shade(Main.PictureBox1.Image, 250) < 50)
+                ' A description whose last line carries text ends there, though no filename or
+                ' guid line follows it.
+                Load(Main, "pine.package")
+                Assert.Equal("Top" & vbCrLf & "Bottom", Main.txtDesc.Text)
+                Assert.Equal("Pine", Main.txtName.Text)
             End Sub)
     End Sub
 

@@ -8,6 +8,15 @@ Public Class StartTests
                 Assert.True(Main.GroupBox1.Visible)
             End Sub)
         Assert.Equal({"Error!: " & WallFloorEditor.Language.NoConfig}, Messages)
+        ' A second line that is not a number is the same mistake, and OK still writes the options.
+        Dim Folder As String = NewFolder()
+        Run(Folder & vbCrLf & "no" & vbCrLf,
+            Sub(Main)
+                Assert.True(Main.GroupBox1.Visible)
+                Main.cmdCloseWTFOptions.PerformClick()
+            End Sub)
+        Assert.Equal({"Error!: " & WallFloorEditor.Language.NoConfig}, Messages)
+        Assert.Equal(Folder & vbCrLf & " 0 " & vbCrLf & vbCrLf, File.ReadAllText(Path.Combine(AppPath, "Options.txt")))
     End Sub
 
     <Fact>
