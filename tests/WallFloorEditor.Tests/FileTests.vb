@@ -1,4 +1,4 @@
-''' <summary>Rename, delete and batch rename (jobs 7, 8 and 10).</summary>
+''' <summary>Rename, delete and batch rename.</summary>
 Public Class FileTests
 
     Private Shared Function Cached(ByVal Name As String) As String

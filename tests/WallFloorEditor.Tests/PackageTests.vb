@@ -1,4 +1,4 @@
-''' <summary>Loading, saving and making the cache (jobs 5, 6 and 9), and the rules they rest on.</summary>
+''' <summary>Loading, saving and making the cache, and the rules they rest on.</summary>
 Public Class PackageTests
 
     Private Shared Function Shade(ByVal Picture As Image, ByVal Y As Integer) As Integer

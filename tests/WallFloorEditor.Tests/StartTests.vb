@@ -1,4 +1,4 @@
-''' <summary>Start, options, choosing a folder, listing packages and About (jobs 1 to 4 and 11).</summary>
+''' <summary>Start, options, choosing a folder, listing packages and About.</summary>
 Public Class StartTests
 
     <Fact>
