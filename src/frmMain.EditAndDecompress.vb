@@ -42,7 +42,7 @@ Partial Friend Class frmMain
 			HandleXOBJ(PackagePath, -1)
 			HandleXFLR(PackagePath)
 			DecompressAllDats()
-			AnalyzeWallorFloor((1))
+			AnalyzeWallorFloor(1)
 			cmdSaveWTF.Enabled = True
 			cmdDeleteWTF.Enabled = True
 			cmdRenameWTF.Enabled = True

@@ -135,7 +135,7 @@ DeCompressionDone:
                     ' The loop ends on the line that closes the description, whether that line is
                     ' the closing tag alone or text before it. The filename and guid checks below
                     ' also stop it at the next known field and skip that line.
-                    Do Until TempCheck = Chr(60) & Chr(47) & "AnyString>"
+                    Do Until TempCheck = "</AnyString>"
                         TempCheck = lstXOBJ.Items(TempForward2)
                         If InStr(TempCheck, "<AnyString key=""filename""") >= 1 Then
                             TempForward2 = TempForward2 + 1
@@ -145,7 +145,7 @@ DeCompressionDone:
                             TempForward2 = TempForward2 + 1
                             Exit Do
                         End If
-                        If TempCheck = Chr(60) & Chr(47) & "AnyString>" Then
+                        If TempCheck = "</AnyString>" Then
                             TempForward2 = TempForward2 + 1
                         ElseIf Microsoft.VisualBasic.Right(TempCheck, 12) = "</AnyString>" Then
                             TempCheck = Microsoft.VisualBasic.Left(TempCheck, Len(TempCheck) - 12)

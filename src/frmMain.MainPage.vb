@@ -42,10 +42,9 @@ Partial Friend Class frmMain
         If lstRecursive.Items.Count <> 0 Then
 
             Dim msgboxvar As Long
-            ' Style 4 shows Yes/No buttons, and 6 is the value returned for Yes.
-            msgboxvar = MsgBox("WARNING! While pre-generating the cache will GREATLY improve the performance of the program it is BEST if you leave it generate the cache while you are not going to be using the program, ESPECIALLY if you have a LARGE amount of walls, floors, and terrain paints. Therefore, it is reccommended that you let it generate the cache at a time when you won't be using the computer, such as while you are at work, school, or sleeping." & Environment.NewLine & Environment.NewLine & "Are you sure you wish to continue with generating the cache?", 4, "Are You Sure?")
+            msgboxvar = MsgBox("WARNING! While pre-generating the cache will GREATLY improve the performance of the program it is BEST if you leave it generate the cache while you are not going to be using the program, ESPECIALLY if you have a LARGE amount of walls, floors, and terrain paints. Therefore, it is reccommended that you let it generate the cache at a time when you won't be using the computer, such as while you are at work, school, or sleeping." & Environment.NewLine & Environment.NewLine & "Are you sure you wish to continue with generating the cache?", MsgBoxStyle.YesNo, "Are You Sure?")
 
-            If msgboxvar = 6 Then
+            If msgboxvar = MsgBoxResult.Yes Then
                 Dim Counter As Long
                 Counter = 0
 
@@ -96,13 +95,12 @@ Partial Friend Class frmMain
                     End If
                 Loop
 
-                ' 64 shows the information icon; 48 elsewhere shows the exclamation icon.
-                MsgBox("Cache generation complete!", 64, "Information")
+                MsgBox("Cache generation complete!", MsgBoxStyle.Information, "Information")
             End If
 
         Else
 
-            MsgBox("You have not selected a directory to generate cache for! Please select a directory using the directory list box and push the 'Select This Directory' button.", 48, Language.GenericError)
+            MsgBox("You have not selected a directory to generate cache for! Please select a directory using the directory list box and push the 'Select This Directory' button.", MsgBoxStyle.Exclamation, Language.GenericError)
 
         End If
 
@@ -119,9 +117,9 @@ Partial Friend Class frmMain
 
             Dim msgboxvar As Long
             ' Don't ask the user if they want to continue if it can't continue...
-            msgboxvar = MsgBox("Renaming may take a while (though not as long as generating cache), especially if you have a large amount of downloads. Do you want to continue and perform the batch renaming operation now?", 4, "Are You Sure?")
+            msgboxvar = MsgBox("Renaming may take a while (though not as long as generating cache), especially if you have a large amount of downloads. Do you want to continue and perform the batch renaming operation now?", MsgBoxStyle.YesNo, "Are You Sure?")
 
-            If msgboxvar = 6 Then
+            If msgboxvar = MsgBoxResult.Yes Then
                 Dim Counter As Long
                 Counter = 0
 
@@ -198,12 +196,12 @@ Partial Friend Class frmMain
                     End If
                 Loop
 
-                MsgBox("Renaming Complete!", 64, "Information")
+                MsgBox("Renaming Complete!", MsgBoxStyle.Information, "Information")
             End If
 
         Else
 
-            MsgBox("You have not selected a directory to rename files in! Please select a directory using the directory list box and push the 'Select This Directory' button.", 48, Language.GenericError)
+            MsgBox("You have not selected a directory to rename files in! Please select a directory using the directory list box and push the 'Select This Directory' button.", MsgBoxStyle.Exclamation, Language.GenericError)
 
         End If
 

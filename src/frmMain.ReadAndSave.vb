@@ -248,7 +248,7 @@ Partial Friend Class frmMain
                     band4 = "0" & band4
                 End If
                 Resource = band1 & band2 & band3 & band4
-                lstResources.Items.Add((Resource))
+                lstResources.Items.Add(Resource)
 
                 Byte1Pos4 = Byte1Pos4 + 4
                 Byte2Pos4 = Byte2Pos4 + 4
@@ -284,7 +284,7 @@ Partial Friend Class frmMain
                     band4 = "0" & band4
                 End If
                 Resource = band1 & band2 & band3 & band4
-                lstGroups.Items.Add((Resource))
+                lstGroups.Items.Add(Resource)
                 Byte1Pos4 = Byte1Pos4 + 4
                 Byte2Pos4 = Byte2Pos4 + 4
                 Byte3Pos4 = Byte3Pos4 + 4
@@ -319,7 +319,7 @@ Partial Friend Class frmMain
                     band4 = "0" & band4
                 End If
                 Resource = band1 & band2 & band3 & band4
-                lstInstance.Items.Add((Resource))
+                lstInstance.Items.Add(Resource)
 
                 ' Entries are 20 bytes (type, group, instance, offset, size) or 24 bytes with a
                 ' second instance field. The layout is inferred from index size divided by
@@ -360,7 +360,7 @@ Partial Friend Class frmMain
                         band4 = "0" & band4
                     End If
                     Resource = band1 & band2 & band3 & band4
-                    lstInstance2.Items.Add((Resource))
+                    lstInstance2.Items.Add(Resource)
 
                 Else
 
@@ -405,7 +405,7 @@ Partial Friend Class frmMain
                 ' file byte order, e.g. bytes 60 01 00 00 give offset 352 but the text "60010000".
                 OffSetOfDATA = "&H" & band4 & band3 & band2 & band1
 
-                lstOffset.Items.Add((OffSetOfDATA))
+                lstOffset.Items.Add(OffSetOfDATA)
                 Byte1Pos4 = Byte1Pos4 + 4
                 Byte2Pos4 = Byte2Pos4 + 4
                 Byte3Pos4 = Byte3Pos4 + 4
@@ -441,7 +441,7 @@ Partial Friend Class frmMain
                 End If
                 Dim SizeOfDATA As Long
                 SizeOfDATA = "&H" & band4 & band3 & band2 & band1
-                lstSize.Items.Add((SizeOfDATA))
+                lstSize.Items.Add(SizeOfDATA)
                 ' The exit test runs only after a full entry has been read, so at least one entry
                 ' is always read. The lists stay parallel: item n in each list belongs to index
                 ' entry n.

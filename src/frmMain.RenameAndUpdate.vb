@@ -72,7 +72,7 @@ Partial Friend Class frmMain
         FileClose(2)
 
         FileOpen(2, AppPath & "\Temp.txt", OpenMode.Binary)
-        SourcePos = 1.0#
+        SourcePos = 1
         SourceLen = FileLen(AppPath & "\Temp.txt")
         FileOpen(1, AppPath & "\" & DatFileName, OpenMode.Binary)
         TargetLen = FileLen(AppPath & "\" & DatFileName)
@@ -97,7 +97,7 @@ Partial Friend Class frmMain
         Desc = Desc.Replace(Chr(13) & Chr(10), Chr(10))
         Print(2, Desc)
         FileClose(2)
-        SourcePos = 1.0#
+        SourcePos = 1
         FileOpen(2, AppPath & "\Temp.txt", OpenMode.Binary)
         SourceLen = FileLen(AppPath & "\Temp.txt")
         FileOpen(1, AppPath & "\" & DatFileName, OpenMode.Binary)
@@ -119,7 +119,7 @@ Partial Friend Class frmMain
         Price = Price.Replace(Chr(13) & Chr(10), Chr(10))
         Print(2, Price)
         FileClose(2)
-        SourcePos = 1.0#
+        SourcePos = 1
         FileOpen(2, AppPath & "\Temp.txt", OpenMode.Binary)
         SourceLen = FileLen(AppPath & "\Temp.txt")
         FileOpen(1, AppPath & "\" & DatFileName, OpenMode.Binary)
@@ -260,21 +260,21 @@ LoopStart:
                 lstXOBJ.Items.Item(CurrPos) = TempStr
                 CurrPos = CurrPos + 1
             Else
-                CurrPos = CurrPos + (1.0#)
+                CurrPos = CurrPos + 1
             End If
         Loop
 
-        CurrPos = 0.0#
+        CurrPos = 0
         XOBJstr = lstXOBJ.Items.Item(CurrPos)
-        CurrPos = CurrPos + 1.0#
+        CurrPos = CurrPos + 1
         ' TotalSize matches the list count after any removals, so every remaining line is joined
         ' with LF and no blank line is added.
         Do Until CurrPos = TotalSize
             XOBJstr = XOBJstr & Chr(10) & lstXOBJ.Items.Item(CurrPos)
-            CurrPos = CurrPos + 1.0#
+            CurrPos = CurrPos + 1
         Loop
         ' A ">" is appended after the last joined line.
-        XOBJstr = XOBJstr & Chr(62)
+        XOBJstr = XOBJstr & ">"
         XOBJstr = XOBJstr.Replace(Chr(13) & Chr(10), Chr(10))
         ' The dat file is deleted and rewritten in full from the joined lines.
         Kill(AppPath & "\" & DatFileName)
@@ -502,7 +502,7 @@ LoopStart:
 
             'Calculate offset for next TGI
             Offset = Offset + CDbl("&H" & TempStr)
-            CurrPos = CurrPos + 1.0#
+            CurrPos = CurrPos + 1
         Loop
     End Sub
     Public Sub SortList()
