@@ -9,24 +9,19 @@ Partial Friend Class frmMain
 	''' is used as a list index throughout.
 	''' </summary>
 	Private Sub cmdEditWTF_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdEditWTF.Click
-		Dim PackagePath, DatNames() As String
+		Dim PackagePath As String
 		Dim DatName As String
-		Dim DatNameIndex As Short
 		
 		txtPackagePath.Text = DirListBox1.Path + "\" + lstRecursive.Items(lstRecursive.SelectedIndex)
 		PackagePath = txtPackagePath.Text
 		If File.Exists(txtPackagePath.Text) Then
 			lstDatFileNames.Items.Clear()
-			DatNameIndex = -1
 			' Deletes every *.dat in the application folder so files from the previous package
 			' can't mix with the ones extracted next. Dir() with no argument continues the same
 			' pattern search.
 			DatName = Dir(Constants.AppPath & "\*.dat")
 			Do While DatName <> vbNullString
-				DatNameIndex = DatNameIndex + 1
-				ReDim Preserve DatNames(0 To DatNameIndex)
-				DatNames(DatNameIndex) = DatName
-				Kill(Constants.AppPath & "\" & DatNames(DatNameIndex))
+				Kill(Constants.AppPath & "\" & DatName)
 				DatName = Dir()
 			Loop 
 			txtPrice.Text = ""
@@ -62,8 +57,8 @@ Partial Friend Class frmMain
 	''' ListIndex to match. File numbers 1 and 2 must not already be open.
 	''' </summary>
 	Public Sub Decompress(ByVal DatName As String, ByVal ListIndex As Long)
-		Dim Byte1, Byte2, Byte3, Byte4, Byte5, TempByte As Byte
-		Dim UncompressedSize, FileLength, CompressedSize, Unknown1, Unknown2, Unknown3, Offset1, Offset2, Length, Position As Long
+		Dim Byte1, Byte2, Byte3, Byte4, TempByte As Byte
+		Dim UncompressedSize, FileLength, CompressedSize, Unknown2, Offset1, Offset2, Length, Position As Long
 		Dim CompressedSizeIn3Bytes, HexByte1, HexByte2, HexByte3 As String
 		
 		'== Open the DAT file containing the compressed information ==
@@ -285,8 +280,8 @@ Partial Friend Class frmMain
 	''' template header, and shows it when ImageName is given. File numbers 1-3 must be free.
 	''' </summary>
 	Public Sub DecompressTXTR(ByVal DatName As String, ByVal Type As String, Optional ByVal ImageName As String = "")
-		Dim Byte1, Byte2, Byte3, Byte4, Byte5, TempByte As Byte
-		Dim UncompressedSize, FileLength, CompressedSize, Unknown1, Unknown2, Unknown3, Offset1, Offset2, Length, Position, Position2 As Long
+		Dim Byte1, Byte2, Byte3, Byte4, TempByte As Byte
+		Dim UncompressedSize, FileLength, CompressedSize, Unknown2, Offset1, Offset2, Length, Position, Position2 As Long
 		Dim CompressedSizeIn3Bytes, HexByte1, HexByte2, HexByte3 As String
 		Dim NullCount As Long
 		Dim NullMark As Long
@@ -652,8 +647,7 @@ Skip11:
 		
 		' With no ImageName, only the files are produced and the preview is left unchanged.
 		If ImageName <> "" Then
-			Dim Tempdds As System.Drawing.Bitmap = DevIL.DevIL.LoadBitmap(Constants.AppPath & "\Image.dds")
-			PictureBox1.Image = Tempdds
+			PictureBox1.Image = DevIL.DevIL.LoadBitmap(Constants.AppPath & "\Image.dds")
 			' Added after the preview is set, so the error picture that Cache shows for an
 			' unreadable Image.dds is what stays.
 			Cache(ImageName, "Add", "", "")

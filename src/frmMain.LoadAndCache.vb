@@ -14,7 +14,6 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub AnalyzeWallorFloor(Optional ByVal Action As Long = 1)
         Dim X As Byte
-        Dim TempString As String
         Dim TempHigh As Long
         Dim TempCount As Long
         Dim strStuff As String
@@ -54,8 +53,7 @@ ANOTHER:
 
                     TempCount = TempCount + 1
                 Else
-                    TempString = Chr(X)
-                    txtName.Text = txtName.Text & TempString
+                    txtName.Text = txtName.Text & Chr(X)
                     TempCount = TempCount + 1
                 End If
             Loop
@@ -77,8 +75,7 @@ ANOTHER:
 
                     TempCount = TempCount + 1
                 Else
-                    TempString = Chr(X)
-                    txtName.Text = txtName.Text & TempString
+                    txtName.Text = txtName.Text & Chr(X)
                     TempCount = TempCount + 1
                 End If
             Loop
@@ -334,9 +331,7 @@ ANOTHER2:
     Public Sub HandleTXTR(ByVal PackagePath As String, Optional ByVal Action As Long = -1)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Groups As String
         Dim Instance As Long
-        Dim XfilePos As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -346,10 +341,8 @@ ANOTHER2:
         While Not Count = Total
 
             If strSearch = lstResources.Items(Count) Then
-                XfilePos = lstOffset.Items.Count
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Groups = lstGroups.Items(Count)
                 Instance = Count + 1
 
                 DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
@@ -365,9 +358,7 @@ ANOTHER2:
     Public Sub HandleMATD(ByVal PackagePath As String, Optional ByVal Action As Long = -1)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Groups As String
         Dim Instance As Long
-        Dim XfilePos As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -377,10 +368,8 @@ ANOTHER2:
         While Not Count = Total
 
             If strSearch = lstResources.Items(Count) Then
-                XfilePos = lstOffset.Items.Count
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Groups = lstGroups.Items(Count)
                 Instance = Count + 1
 
                 DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
@@ -397,9 +386,7 @@ ANOTHER2:
     Public Sub HandleSTRFile(ByVal PackagePath As String)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Groups As String
         Dim Instance As Long
-        Dim XfilePos As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -409,11 +396,8 @@ ANOTHER2:
         While Not Count = Total
 
             If strSearch = lstResources.Items(Count) Then
-                XfilePos = lstOffset.Items.Count
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Groups = lstGroups.Items(Count)
-                Dim strInstance As String = lstInstance.Items(Count)
                 Instance = Count + 1
 
                 DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
@@ -429,9 +413,7 @@ ANOTHER2:
     Public Sub HandleXOBJ(ByVal PackagePath As String, Optional ByVal Action As Long = -1)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Groups As String
         Dim Instance As Long
-        Dim XfilePos As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -441,10 +423,8 @@ ANOTHER2:
         While Not Count = Total
 
             If strSearch = lstResources.Items(Count) Then
-                XfilePos = lstOffset.Items.Count
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Groups = lstGroups.Items(Count)
                 Instance = Count + 1
 
                 DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
@@ -456,20 +436,14 @@ ANOTHER2:
     End Sub
     Public Sub DecompressAllDats()
         Dim TotalItems, NextItem As Long
-        Dim Files22() As String
         Dim fname22 As String
-        Dim X22 As Short
 
         lstDatFileNames.Items.Clear()
-        X22 = -1
         ' Dir returns names in directory order, so the dat list follows it, and so does which dat
         ' AnalyzeWallorFloor meets first.
         fname22 = Dir(AppPath & "\*.dat", FileAttribute.Normal)
         While fname22 <> System.String.Empty
-            X22 = X22 + 1
-            ReDim Preserve Files22(X22)
-            Files22(X22) = fname22
-            lstDatFileNames.Items.Add(Files22(X22))
+            lstDatFileNames.Items.Add(fname22)
             fname22 = Dir() ' Next File
         End While
         ''''''''''''''''''''''''''''''''''''
@@ -524,24 +498,11 @@ DeCompressAnother:
     Private Function Recursive(ByVal oDir As System.IO.DirectoryInfo, ByVal intLevel As Integer, ByVal SubDirName As String)
         Dim X As Integer
 
-        Dim Z As Short
-        Dim Files() As String
         Dim fname As String
 
-        Dim DirOps As System.IO.FileInfo() = oDir.GetFiles
-
-        For X = 0 To DirOps.Length - 1
-
-        Next X
-
-        Z = -1
         fname = Dir(SubDirName & "\*.package", FileAttribute.Normal) ' Get the first file
         While fname <> System.String.Empty ' Loop until no more files are found
-            Z = Z + 1 ' Since dims start at 0
-            ReDim Preserve Files(Z) ' Resize the array preserving the data
-            Files(Z) = fname ' Assigns filename to the array
-
-            lstRecursive.Items.Add(SubDirName & "\" & Files(Z)) ' Add file name to listbox
+            lstRecursive.Items.Add(SubDirName & "\" & fname) ' Add file name to listbox
             fname = Dir() ' Get the next file
         End While
 

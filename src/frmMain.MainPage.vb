@@ -16,21 +16,13 @@ Partial Friend Class frmMain
 #Region "Main Page"
     
     Private Sub cmdLoadDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLoadDir.Click
-        ' A Short index caps the list at 32767 files; starting at -1 puts the first match at index
-        ' 0.
-        Dim intNumFiles As Short
         lstRecursive.Items.Clear()
-        Dim Files() As String
         Dim strFile As String
-        intNumFiles = -1
         ' Dir with a pattern starts the search, each Dir() with no arguments returns the next
         ' match, and "" means there are no more.
         strFile = VB.FileSystem.Dir(DirListBox1.Path & "\" & "*.package", FileAttribute.Normal)
         Do Until strFile = ""
-            intNumFiles = intNumFiles + 1
-            ReDim Preserve Files(intNumFiles)
-            Files(intNumFiles) = strFile
-            lstRecursive.Items.Add(Files(intNumFiles))
+            lstRecursive.Items.Add(strFile)
             strFile = VB.FileSystem.Dir()
         Loop
         ' search and populate all wallpack files in the current directory
@@ -59,18 +51,12 @@ Partial Friend Class frmMain
 
                     If File.Exists(txtPackagePath.Text) = True Then
                         lstDatFileNames.Items.Clear()
-                        Dim I As Short
-                        Dim Files() As String
                         Dim strFile As String
-                        I = -1
                         ' Clears every .dat file in the application folder before loading, so
                         ' files from the previous package are not processed with this one.
                         strFile = VB.FileSystem.Dir(Constants.AppPath & "\" & "*.dat", FileAttribute.Normal)
                         Do Until strFile = Nothing
-                            I = I + 1
-                            ReDim Preserve Files(I)
-                            Files(I) = strFile
-                            VB.Kill(Constants.AppPath & "\" & Files(I))
+                            VB.Kill(Constants.AppPath & "\" & strFile)
                             strFile = VB.FileSystem.Dir()
                         Loop
 
@@ -138,16 +124,10 @@ Partial Friend Class frmMain
                     ' run all of this stuff. If not, remove that file from the listbox.
                     If File.Exists(txtPackagePath.Text) = True Then
                         lstDatFileNames.Items.Clear()
-                        Dim I As Short
-                        Dim Files() As String
                         Dim strFile As String
-                        I = -1
                         strFile = VB.FileSystem.Dir(Constants.AppPath & "\" & "*.dat", FileAttribute.Normal)
                         Do Until strFile = Nothing
-                            I = I + 1
-                            ReDim Preserve Files(I)
-                            Files(I) = strFile
-                            VB.Kill(Constants.AppPath & "\" & Files(I))
+                            VB.Kill(Constants.AppPath & "\" & strFile)
                             strFile = VB.FileSystem.Dir()
                         Loop
 
@@ -232,16 +212,10 @@ Error1:
         ' run all of this stuff. If not, remove that file from the listbox.
         If File.Exists(txtPackagePath.Text) = True Then
             lstDatFileNames.Items.Clear()
-            Dim I As Short
-            Dim Files() As String
             Dim strFile As String
-            I = -1
             strFile = VB.FileSystem.Dir(Constants.AppPath & "\" & "*.dat", FileAttribute.Normal)
             Do Until strFile = Nothing
-                I = I + 1
-                ReDim Preserve Files(I)
-                Files(I) = strFile
-                VB.Kill(Constants.AppPath & "\" & Files(I))
+                VB.Kill(Constants.AppPath & "\" & strFile)
                 strFile = VB.FileSystem.Dir()
             Loop
 

@@ -23,18 +23,12 @@ Partial Friend Class frmMain
     End Property
 	
 	Private Sub cmdExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
-        Dim FilesToDelete() As String
-        Dim FileIndex As Short
         Dim FoundFile As String
-        FileIndex = -1
         ' Every .dat working file in the application folder is deleted on exit. Dir() with no
         ' argument continues the same search.
         FoundFile = Dir(AppPath & "\*.dat")
 		Do Until FoundFile = vbNullString
-			FileIndex = FileIndex + 1
-            ReDim Preserve FilesToDelete(FileIndex)
-            FilesToDelete(FileIndex) = FoundFile
-			Kill(AppPath & "\" & FilesToDelete(FileIndex))
+			Kill(AppPath & "\" & FoundFile)
             FoundFile = Dir()
         Loop 
         Me.Close()
@@ -63,23 +57,13 @@ Partial Friend Class frmMain
         Dim FileBin3 As Byte
         Dim FileBin4 As Byte
         Dim Resource As String
-        Dim TotalFileSize As Long
         ' A 96-byte file is only the header with no resources, so the lists are left empty.
         If (FileLen(PackagePath) <> 96) Then
-            TotalFileSize = FileLen(PackagePath)
             '*************************************INDEXOFFSET********************************
-            Dim Byte1Pos As Long
-            Byte1Pos = 44
-            Dim Byte2Pos As Long
-            Byte2Pos = 43
-            Dim Byte3Pos As Long
-            Byte3Pos = 42
-            Dim Byte4Pos As Long
-            Byte4Pos = 41
-            FileGet(1, FileBin1, Byte1Pos)
-            FileGet(1, FileBin2, Byte2Pos)
-            FileGet(1, FileBin3, Byte3Pos)
-            FileGet(1, FileBin4, Byte4Pos)
+            FileGet(1, FileBin1, 44)
+            FileGet(1, FileBin2, 43)
+            FileGet(1, FileBin3, 42)
+            FileGet(1, FileBin4, 41)
             Dim band1 As String
             band1 = Hex(FileBin1)
             Dim band2 As String
@@ -119,18 +103,10 @@ Partial Friend Class frmMain
 
 
             '*******************************RESOURCECOUNT****************************************
-            Dim Byte1Pos2 As Long
-            Byte1Pos2 = 40
-            Dim Byte2Pos2 As Long
-            Byte2Pos2 = 39
-            Dim Byte3Pos2 As Long
-            Byte3Pos2 = 38
-            Dim Byte4Pos2 As Long
-            Byte4Pos2 = 37
-            FileGet(1, FileBin1, Byte1Pos2)
-            FileGet(1, FileBin2, Byte2Pos2)
-            FileGet(1, FileBin3, Byte3Pos2)
-            FileGet(1, FileBin4, Byte4Pos2)
+            FileGet(1, FileBin1, 40)
+            FileGet(1, FileBin2, 39)
+            FileGet(1, FileBin3, 38)
+            FileGet(1, FileBin4, 37)
             band1 = Hex(FileBin1)
             band2 = Hex(FileBin2)
             band3 = Hex(FileBin3)
@@ -157,22 +133,13 @@ Partial Friend Class frmMain
             End If
             Dim ResourceCount As Long
             ResourceCount = "&H" & band1 & band2 & band3 & band4
-            txtResourceCount.Text = ""
             txtResourceCount.Text = ResourceCount
 
             '***************************************SIZEOFTHEINDEX*************************************************
-            Dim Byte1Pos3 As Long
-            Byte1Pos3 = 48
-            Dim Byte2Pos3 As Long
-            Byte2Pos3 = 47
-            Dim Byte3Pos3 As Long
-            Byte3Pos3 = 46
-            Dim Byte4Pos3 As Long
-            Byte4Pos3 = 45
-            FileGet(1, FileBin1, Byte1Pos3)
-            FileGet(1, FileBin2, Byte2Pos3)
-            FileGet(1, FileBin3, Byte3Pos3)
-            FileGet(1, FileBin4, Byte4Pos3)
+            FileGet(1, FileBin1, 48)
+            FileGet(1, FileBin2, 47)
+            FileGet(1, FileBin3, 46)
+            FileGet(1, FileBin4, 45)
             band1 = Hex(FileBin1)
             band2 = Hex(FileBin2)
             band3 = Hex(FileBin3)
@@ -199,15 +166,10 @@ Partial Friend Class frmMain
             End If
             Dim SizeOfTheIndex As Long
             SizeOfTheIndex = "&H" & band1 & band2 & band3 & band4
-            txtIndexSize.Text = ""
             txtIndexSize.Text = SizeOfTheIndex
 
 
             ' *************************************************START LOOPING******************************************************************************
-            Dim i As Integer
-            Dim Looper As Integer
-            Looper = 0
-            i = 0
             Dim Byte1Pos4 As Long
             ' The index offset read from the header is 0-based, so the first index byte is at
             ' position IndexOffset + 1.
@@ -478,7 +440,6 @@ ErrHandler:
     ''' </summary>
     Public Function DumpResourceData(ByVal PackagePath As String, ByVal ResourceOffset As Integer, ByVal ResourceNumber As Integer, ByVal ResourceSize As Integer, ByVal ResourceType As String)
         FileOpen(1, PackagePath, OpenMode.Binary)
-        Dim Resource As String
         Dim BytePos As Long
         BytePos = ResourceOffset + 1
         Dim ByteIndex As Integer

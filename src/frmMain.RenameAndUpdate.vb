@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
-Imports stdole
 Imports DevIL
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
@@ -60,7 +59,7 @@ Partial Friend Class frmMain
     ''' dat file must already exist.
     ''' </summary>
     Public Sub UpdateSTRResource(ByVal DatFileName As String, ByVal Name As String, ByVal Desc As String, ByVal Price As String)
-        Dim SourcePos As Long, TargetPos As Long
+        Dim SourcePos As Long
         Dim SourceLen As Long, TargetLen As Long
         Dim MyByte As Byte
 
@@ -538,7 +537,7 @@ CheckStart:
     Public Sub HandleXFLR(ByVal PackagePath As String)
         Const TGI As String = "7EDBCA4D"
 
-        Dim x1 As Integer, x2 As Integer, GroupStr As String
+        Dim x1 As Integer, x2 As Integer
         Dim MyOffset As Long, MyGroup As Long, MySize As Long
 
         x2 = lstResources.Items.Count
@@ -547,10 +546,8 @@ CheckStart:
         Do Until x1 = x2
 
             If TGI = lstResources.Items.Item(x1) Then
-                MyOffset = lstOffset.Items.Count
                 MyOffset = lstOffset.Items.Item(x1)
                 MySize = lstSize.Items.Item(x1)
-                GroupStr = lstGroups.Items.Item(x1)
                 ' DumpResourceData receives the 1-based position of the resource, not the group
                 ' text.
                 MyGroup = x1 + 1

@@ -522,18 +522,12 @@ Partial Friend Class frmMain
 	End Sub
 	
 	Private Sub frmMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        Dim Files() As String
         Dim SrcFile As String
-        Dim Counter As Short
-        Counter = -1
         ' Every .img file in the application folder is deleted at startup. Dir() without arguments
         ' continues the same search.
         SrcFile = Dir(AppPath & "\*.img")
         Do While SrcFile <> vbNullString
-            Counter = Counter + 1
-            ReDim Preserve Files(Counter)
-            Files(Counter) = SrcFile
-            Kill(AppPath & "\" & Files(Counter))
+            Kill(AppPath & "\" & SrcFile)
             SrcFile = Dir()
         Loop 
 
