@@ -406,93 +406,93 @@ Partial Friend Class frmMain
         FileOpen(1, txtPackagePath.Text, OpenMode.Binary)
         FileOpen(2, AppPath & "\Header.dat", OpenMode.Binary)
 		
-        Dim Lp As Long
-        Dim TotalQty As Long
-        Dim LenOfFile, End_Renamed As Long
-        Dim Lp3 As Long
-        Dim Lp3h As Long
-        Dim FileX As String
-        Dim FileYA As Byte
+        Dim ResourceIndex As Long
+        Dim DatIndex As Long
+        Dim LenOfFile, DatCount As Long
+        Dim ReadPos As Long
+        Dim WritePos As Long
+        Dim DatPath As String
+        Dim DatByte As Byte
 		
         ' One is added so the loop copies positions 1 through the file length, and an empty file
-        ' copies nothing. Lp3h keeps the output position across every piece appended below.
+        ' copies nothing. WritePos keeps the output position across every piece appended below.
         LenOfFile = FileLen(AppPath & "\Header.dat") + 1
-        Lp3h = 1
-        Lp3 = 1
-        Do Until LenOfFile = Lp3
-            FileGet(2, FileYA, Lp3)
-            FilePut(1, FileYA, Lp3h)
-            Lp3 = Lp3 + 1
-            Lp3h = Lp3h + 1
+        WritePos = 1
+        ReadPos = 1
+        Do Until LenOfFile = ReadPos
+            FileGet(2, DatByte, ReadPos)
+            FilePut(1, DatByte, WritePos)
+            ReadPos = ReadPos + 1
+            WritePos = WritePos + 1
         Loop 
-        End_Renamed = lstDatFileNames.Items.Count
-        TotalQty = 0
+        DatCount = lstDatFileNames.Items.Count
+        DatIndex = 0
         FileClose(2)
 		
-        Dim TotalX As Long
-        Dim DLetter As String
-        TotalX = lstResources.Items.Count
-        Lp = 0
+        Dim ResourceCount As Long
+        Dim ResourceType As String
+        ResourceCount = lstResources.Items.Count
+        ResourceIndex = 0
 		
         ' Resource files are appended in lstResources order with no padding, followed by
         ' Index.dat.
-        Do Until Lp = TotalX
-            DLetter = lstResources.Items.Item(CInt(Lp))
-            TotalQty = 0
+        Do Until ResourceIndex = ResourceCount
+            ResourceType = lstResources.Items.Item(CInt(ResourceIndex))
+            DatIndex = 0
 			
-            Do Until TotalQty = End_Renamed
-                If InStr(lstDatFileNames.Items.Item(CInt(TotalQty)), DLetter) >= 1 Then
+            Do Until DatIndex = DatCount
+                If InStr(lstDatFileNames.Items.Item(CInt(DatIndex)), ResourceType) >= 1 Then
                     ' The name must end in "ResourceData", the one-based entry number and ".dat",
                     ' so the third resource looks for a name ending in "ResourceData3.dat", which
                     ' "ResourceData13.dat" does not. Only the first such name is copied.
-                    If StrComp(VB.Right(lstDatFileNames.Items.Item(CInt(TotalQty)), Len("ResourceData" & (Lp + 1) & ".dat")), "ResourceData" & (Lp + 1) & ".dat") = 0 Then
-                        FileX = AppPath & "\" & lstDatFileNames.Items.Item(CInt(TotalQty))
-                        LenOfFile = FileLen(FileX)
+                    If StrComp(VB.Right(lstDatFileNames.Items.Item(CInt(DatIndex)), Len("ResourceData" & (ResourceIndex + 1) & ".dat")), "ResourceData" & (ResourceIndex + 1) & ".dat") = 0 Then
+                        DatPath = AppPath & "\" & lstDatFileNames.Items.Item(CInt(DatIndex))
+                        LenOfFile = FileLen(DatPath)
                         LenOfFile = LenOfFile + 1
-                        Lp3 = 1
-                        FileOpen(2, FileX, OpenMode.Binary)
-                        Do Until LenOfFile = Lp3
-                            FileGet(2, FileYA, Lp3)
-                            FilePut(1, FileYA, Lp3h)
-                            Lp3 = Lp3 + 1
-                            Lp3h = Lp3h + 1
+                        ReadPos = 1
+                        FileOpen(2, DatPath, OpenMode.Binary)
+                        Do Until LenOfFile = ReadPos
+                            FileGet(2, DatByte, ReadPos)
+                            FilePut(1, DatByte, WritePos)
+                            ReadPos = ReadPos + 1
+                            WritePos = WritePos + 1
                         Loop 
                         FileClose(2)
                         Exit Do
                     End If
-                    TotalQty = TotalQty + 1
-                ElseIf StrComp(DLetter, "EF1E6BE8") = 0 Then 
-                    FileX = AppPath & "\" & "CompressionIndex.dat"
-                    LenOfFile = FileLen(FileX)
+                    DatIndex = DatIndex + 1
+                ElseIf StrComp(ResourceType, "EF1E6BE8") = 0 Then 
+                    DatPath = AppPath & "\" & "CompressionIndex.dat"
+                    LenOfFile = FileLen(DatPath)
                     LenOfFile = LenOfFile + 1
-                    Lp3 = 1
-                    FileOpen(2, FileX, OpenMode.Binary)
-                    Do Until LenOfFile = Lp3
-                        FileGet(2, FileYA, Lp3)
-                        FilePut(1, FileYA, Lp3h)
-                        Lp3 = Lp3 + 1
-                        Lp3h = Lp3h + 1
+                    ReadPos = 1
+                    FileOpen(2, DatPath, OpenMode.Binary)
+                    Do Until LenOfFile = ReadPos
+                        FileGet(2, DatByte, ReadPos)
+                        FilePut(1, DatByte, WritePos)
+                        ReadPos = ReadPos + 1
+                        WritePos = WritePos + 1
                     Loop 
                     FileClose(2)
                     Exit Do
                 Else
-                    TotalQty = TotalQty + 1
+                    DatIndex = DatIndex + 1
                 End If
             Loop 
-            Lp = Lp + 1
+            ResourceIndex = ResourceIndex + 1
 			
         Loop 
 		
-        FileX = AppPath & "\Index.dat"
-        LenOfFile = FileLen(FileX)
+        DatPath = AppPath & "\Index.dat"
+        LenOfFile = FileLen(DatPath)
         LenOfFile = LenOfFile + 1
-        FileOpen(2, FileX, OpenMode.Binary)
-        Lp3 = 1
-        Do Until LenOfFile = Lp3
-            FileGet(2, FileYA, Lp3)
-            FilePut(1, FileYA, Lp3h)
-            Lp3 = Lp3 + 1
-            Lp3h = Lp3h + 1
+        FileOpen(2, DatPath, OpenMode.Binary)
+        ReadPos = 1
+        Do Until LenOfFile = ReadPos
+            FileGet(2, DatByte, ReadPos)
+            FilePut(1, DatByte, WritePos)
+            ReadPos = ReadPos + 1
+            WritePos = WritePos + 1
         Loop 
 		
         FileClose(1)
