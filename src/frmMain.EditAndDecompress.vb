@@ -58,8 +58,8 @@ Partial Friend Class frmMain
 	''' </summary>
 	Public Sub Decompress(ByVal DatName As String, ByVal ListIndex As Long)
 		Dim Byte1, Byte2, Byte3, Byte4, TempByte As Byte
-		Dim UncompressedSize, FileLength, CompressedSize, Unknown2, Offset1, Offset2, Length, Position As Long
-		Dim CompressedSizeIn3Bytes, HexByte1, HexByte2, HexByte3 As String
+		Dim UncompressedSize, FileLength, CompressedSize, CopyEnd, Offset1, Offset2, Length, Position As Long
+		Dim HexByte4, HexByte1, HexByte2, HexByte3 As String
 		
 		'== Open the DAT file containing the compressed information ==
 		FileOpen(1, Constants.AppPath & "\" & DatName, OpenMode.Binary)
@@ -76,7 +76,7 @@ Partial Friend Class frmMain
 		HexByte1 = Hex(Byte1)
 		HexByte2 = Hex(Byte2)
 		HexByte3 = Hex(Byte3)
-		CompressedSizeIn3Bytes = Hex(Byte4)
+		HexByte4 = Hex(Byte4)
 		If HexByte1 = "0" Then
 			HexByte1 = "00"
 		ElseIf Len(HexByte1) = 1 Then 
@@ -92,13 +92,13 @@ Partial Friend Class frmMain
 		ElseIf Len(HexByte3) = 1 Then 
 			HexByte3 = "0" & HexByte3
 		End If
-		If CompressedSizeIn3Bytes = "0" Then
-			CompressedSizeIn3Bytes = "00"
-		ElseIf Len(CompressedSizeIn3Bytes) = 1 Then 
-			CompressedSizeIn3Bytes = "0" & CompressedSizeIn3Bytes
+		If HexByte4 = "0" Then
+			HexByte4 = "00"
+		ElseIf Len(HexByte4) = 1 Then 
+			HexByte4 = "0" & HexByte4
 		End If
 		' Bytes 1-4 are little-endian. For example, 10 27 00 00 gives &H00002710 = 10000.
-		CompressedSize = CLng("&H" & CompressedSizeIn3Bytes & HexByte3 & HexByte2 & HexByte1)
+		CompressedSize = CLng("&H" & HexByte4 & HexByte3 & HexByte2 & HexByte1)
 		
 		'=== Obtain the uncompressed size ===
 		FileGet(1, Byte1, 7)
@@ -167,7 +167,7 @@ Partial Friend Class frmMain
 					FileGet(1, Byte2, Position)
 					Position = Position + 1
 					Length = Byte1 And 3
-					Unknown2 = (((Byte1 And 28) / 4) + 3)
+					CopyEnd = (((Byte1 And 28) / 4) + 3)
 					' For example, Byte1 = 0x25 and Byte2 = 0x10 give 1 literal, a copy of 4
 					' bytes, and a distance of 256+16+1 = 273.
 					Offset1 = ((Byte1 And 96) * 8 + Byte2 + 1)
@@ -175,7 +175,7 @@ Partial Friend Class frmMain
 					' Offset2 = 500, the copy starts at 500-273+1 = 228, which is 273 behind the
 					' position 501 reached after the literal.
 					Offset1 = Offset2 - Offset1 + Length
-					Unknown2 = Unknown2 + Offset1
+					CopyEnd = CopyEnd + Offset1
 					Length = Length + Position
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
@@ -189,7 +189,7 @@ Partial Friend Class frmMain
 					Loop 
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
-						If Offset1 = Unknown2 Or FileLength = UncompressedSize Then
+						If Offset1 = CopyEnd Or FileLength = UncompressedSize Then
 							Exit Do
 						End If
 						' The copy reads back from the output file itself, one byte at a time. A
@@ -207,10 +207,10 @@ Partial Friend Class frmMain
 					FileGet(1, Byte3, Position)
 					Position = Position + 1
 					Length = System.Math.Round((Byte2 And 192) / 64) And 3
-					Unknown2 = (Byte1 And 63) + 4
+					CopyEnd = (Byte1 And 63) + 4
 					Offset1 = ((Byte2 And 63) * 256 + Byte3 + 1)
 					Offset1 = Offset2 - Offset1 + Length
-					Unknown2 = Unknown2 + Offset1
+					CopyEnd = CopyEnd + Offset1
 					Length = Length + Position
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
@@ -224,7 +224,7 @@ Partial Friend Class frmMain
 					Loop 
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
-						If Offset1 = Unknown2 Or FileLength = UncompressedSize Then
+						If Offset1 = CopyEnd Or FileLength = UncompressedSize Then
 							Exit Do
 						End If
 						FileGet(2, TempByte, Offset1)
@@ -242,10 +242,10 @@ Partial Friend Class frmMain
 					FileGet(1, Byte4, Position)
 					Position = Position + 1
 					Length = Byte1 And 3
-					Unknown2 = ((Byte1 And 12) * 64) + Byte4 + 5
+					CopyEnd = ((Byte1 And 12) * 64) + Byte4 + 5
 					Offset1 = (Byte1 And 16) * 4096 + (Byte2 * 256) + Byte3 + 1
 					Offset1 = Offset2 - Offset1 + Length
-					Unknown2 = Unknown2 + Offset1
+					CopyEnd = CopyEnd + Offset1
 					Length = Length + Position
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
@@ -259,7 +259,7 @@ Partial Friend Class frmMain
 					Loop 
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
-						If Offset1 = Unknown2 Or FileLength = UncompressedSize Then
+						If Offset1 = CopyEnd Or FileLength = UncompressedSize Then
 							Exit Do
 						End If
 						FileGet(2, TempByte, Offset1)
@@ -281,8 +281,8 @@ Partial Friend Class frmMain
 	''' </summary>
 	Public Sub DecompressTXTR(ByVal DatName As String, ByVal Type As String, Optional ByVal ImageName As String = "")
 		Dim Byte1, Byte2, Byte3, Byte4, TempByte As Byte
-		Dim UncompressedSize, FileLength, CompressedSize, Unknown2, Offset1, Offset2, Length, Position, Position2 As Long
-		Dim CompressedSizeIn3Bytes, HexByte1, HexByte2, HexByte3 As String
+		Dim UncompressedSize, FileLength, CompressedSize, CopyEnd, Offset1, Offset2, Length, Position, Position2 As Long
+		Dim HexByte4, HexByte1, HexByte2, HexByte3 As String
 		Dim NullCount As Long
 		Dim NullMark As Long
 		Dim TempByte2 As Byte
@@ -310,7 +310,7 @@ Partial Friend Class frmMain
 		HexByte1 = Hex(Byte1)
 		HexByte2 = Hex(Byte2)
 		HexByte3 = Hex(Byte3)
-		CompressedSizeIn3Bytes = Hex(Byte4)
+		HexByte4 = Hex(Byte4)
 		If HexByte1 = "0" Then
 			HexByte1 = "00"
 		ElseIf Len(HexByte1) = 1 Then 
@@ -326,12 +326,12 @@ Partial Friend Class frmMain
 		ElseIf Len(HexByte3) = 1 Then 
 			HexByte3 = "0" & HexByte3
 		End If
-		If CompressedSizeIn3Bytes = "0" Then
-			CompressedSizeIn3Bytes = "00"
-		ElseIf Len(CompressedSizeIn3Bytes) = 1 Then 
-			CompressedSizeIn3Bytes = "0" & CompressedSizeIn3Bytes
+		If HexByte4 = "0" Then
+			HexByte4 = "00"
+		ElseIf Len(HexByte4) = 1 Then 
+			HexByte4 = "0" & HexByte4
 		End If
-		CompressedSize = CLng("&H" & CompressedSizeIn3Bytes & HexByte3 & HexByte2 & HexByte1)
+		CompressedSize = CLng("&H" & HexByte4 & HexByte3 & HexByte2 & HexByte1)
 		
 		'=== Obtain the uncompressed size ===
 		FileGet(1, Byte1, 7)
@@ -420,10 +420,10 @@ Skip5:
 					FileGet(1, Byte2, Position)
 					Position = Position + 1
 					Length = Byte1 And 3
-					Unknown2 = (((Byte1 And 28) / 4) + 3)
+					CopyEnd = (((Byte1 And 28) / 4) + 3)
 					Offset1 = ((Byte1 And 96) * 8 + Byte2 + 1)
 					Offset1 = Offset2 - Offset1 + Length
-					Unknown2 = Unknown2 + Offset1
+					CopyEnd = CopyEnd + Offset1
 					Length = Length + Position
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
@@ -458,7 +458,7 @@ Skip6:
 					Loop 
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
-						If Offset1 = Unknown2 Or FileLength = UncompressedSize Then
+						If Offset1 = CopyEnd Or FileLength = UncompressedSize Then
 							Exit Do
 						End If
 						FileGet(2, TempByte, Offset1)
@@ -493,10 +493,10 @@ Skip7:
 					FileGet(1, Byte3, Position)
 					Position = Position + 1
 					Length = System.Math.Round((Byte2 And 192) / 64) And 3
-					Unknown2 = (Byte1 And 63) + 4
+					CopyEnd = (Byte1 And 63) + 4
 					Offset1 = ((Byte2 And 63) * 256 + Byte3 + 1)
 					Offset1 = Offset2 - Offset1 + Length
-					Unknown2 = Unknown2 + Offset1
+					CopyEnd = CopyEnd + Offset1
 					Length = Length + Position
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
@@ -531,7 +531,7 @@ Skip8:
 					Loop 
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
-						If Offset1 = Unknown2 Or FileLength = UncompressedSize Then
+						If Offset1 = CopyEnd Or FileLength = UncompressedSize Then
 							Exit Do
 						End If
 						FileGet(2, TempByte, Offset1)
@@ -568,10 +568,10 @@ Skip9:
 					FileGet(1, Byte4, Position)
 					Position = Position + 1
 					Length = Byte1 And 3
-					Unknown2 = ((Byte1 And 12) * 64) + Byte4 + 5
+					CopyEnd = ((Byte1 And 12) * 64) + Byte4 + 5
 					Offset1 = (Byte1 And 16) * 4096 + (Byte2 * 256) + Byte3 + 1
 					Offset1 = Offset2 - Offset1 + Length
-					Unknown2 = Unknown2 + Offset1
+					CopyEnd = CopyEnd + Offset1
 					Length = Length + Position
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
@@ -606,7 +606,7 @@ Skip10:
 					Loop 
 					Do 
 						FileLength = FileLen(Constants.AppPath & "\" & DatName)
-						If Offset1 = Unknown2 Or FileLength = UncompressedSize Then
+						If Offset1 = CopyEnd Or FileLength = UncompressedSize Then
 							Exit Do
 						End If
 						FileGet(2, TempByte, Offset1)

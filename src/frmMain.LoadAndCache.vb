@@ -16,9 +16,9 @@ Partial Friend Class frmMain
         Dim X As Byte
         Dim TempHigh As Long
         Dim TempCount As Long
-        Dim strStuff As String
-        Dim strTempDesc As String
-        Dim tempstring2 As String
+        Dim SurfaceTypeStr As String
+        Dim TypeStr As String
+        Dim SubsortStr As String
         Dim strCheck As String
 
         '1 = Format and Load Into Window
@@ -27,12 +27,12 @@ Partial Friend Class frmMain
         UpdateVariables()
 
         lstXOBJ.Items.Clear()
-ANOTHER:
+NextObjectDat:
 
         ' The scan starts at the current DatFilePos, not 0, and only the first dat whose name
         ' contains either ID is parsed.
         If DatFilePos = DatFileCount Then
-            GoTo DeCompressionDone
+            GoTo ObjectRead
         End If
         If InStr(lstDatFileNames.Items(DatFilePos), strCheck) >= 1 Then
             FileOpen(1, AppPath & "\" & lstDatFileNames.Items(DatFilePos), OpenMode.Binary)
@@ -59,7 +59,7 @@ ANOTHER:
             Loop
             lstXOBJ.Items.Add(txtName.Text)
             txtName.Text = ""
-            GoTo DeCompressionDone
+            GoTo ObjectRead
         End If
 
         If InStr(lstDatFileNames.Items(DatFilePos), "7EDBCA4D") >= 1 Then
@@ -81,13 +81,13 @@ ANOTHER:
             Loop
             lstXOBJ.Items.Add(txtName.Text)
             txtName.Text = ""
-            GoTo DeCompressionDone
+            GoTo ObjectRead
         End If
         DatFilePos += 1
-        GoTo ANOTHER
+        GoTo NextObjectDat
 
 
-DeCompressionDone:
+ObjectRead:
         Dim TempForward As Long
         Dim TempForward2 As Long
         Dim TempCheck As String
@@ -171,22 +171,22 @@ DeCompressionDone:
             ElseIf InStr(TempCheck, "<AnyString key=""subsort""") >= 1 Then
                 TempCheck = Strings.Right(TempCheck, Len(TempCheck) - 45)
                 TempCheck = Microsoft.VisualBasic.Left(TempCheck, Len(TempCheck) - 12)
-                tempstring2 = TempCheck
+                SubsortStr = TempCheck
                 TempForward2 = TempForward2 + 1
             ElseIf InStr(TempCheck, "<AnyString key=""surfacetype""") >= 1 Then
                 TempCheck = Strings.Right(TempCheck, Len(TempCheck) - 49)
-                ' An empty surface type leaves strStuff unset, so no floor sound is chosen.
+                ' An empty surface type leaves SurfaceTypeStr unset, so no floor sound is chosen.
                 If TempCheck = "</AnyString>" Then
                     TempForward2 = TempForward2 + 1
                 Else
                     TempCheck = Microsoft.VisualBasic.Left(TempCheck, Len(TempCheck) - 12)
-                    strStuff = TempCheck
+                    SurfaceTypeStr = TempCheck
                     TempForward2 = TempForward2 + 1
                 End If
             ElseIf InStr(TempCheck, "<AnyString key=""type""") >= 1 Then
                 TempCheck = Strings.Right(TempCheck, Len(TempCheck) - 42)
                 TempCheck = Microsoft.VisualBasic.Left(TempCheck, Len(TempCheck) - 12)
-                strTempDesc = TempCheck
+                TypeStr = TempCheck
 
                 If TempCheck = "wall" Then
                     GroupBox3.Visible = True
@@ -194,11 +194,11 @@ DeCompressionDone:
                     cmbFloorSound.Visible = False
                     lblFloorSound.Visible = False
                     GroupBox2.Visible = False
-                    ' tempstring2 and strStuff are only set by subsort and surfacetype lines met
-                    ' earlier in lstXOBJ, so those lines must come before the type line. A value
+                    ' SubsortStr and SurfaceTypeStr are only set by subsort and surfacetype lines
+                    ' met earlier in lstXOBJ, so those lines must come before the type line. A value
                     ' with no matching case leaves the previous radio button or sound text
                     ' unchanged.
-                    Select Case tempstring2
+                    Select Case SubsortStr
                         Case "masonry"
                             rdoMasonWall.Checked = True
                         Case "brick"
@@ -222,7 +222,7 @@ DeCompressionDone:
                     GroupBox3.Visible = False
                     cmbFloorSound.Visible = True
                     lblFloorSound.Visible = True
-                    Select Case tempstring2
+                    Select Case SubsortStr
                         Case "carpet"
                             rdoCarpet.Checked = True
                         Case "brick"
@@ -240,7 +240,7 @@ DeCompressionDone:
                         Case "wood"
                             rdoWood.Checked = True
                     End Select
-                    Select Case strStuff
+                    Select Case SurfaceTypeStr
                         Case "cment"
                             cmbFloorSound.Text = "Cement"
                         Case "cpet"
@@ -285,7 +285,7 @@ DeCompressionDone:
         End If
 
 
-ANOTHER2:
+NextTextureDat:
 
         ' DatFilePos is reset to 0 only when no texture dat is found; after a load it keeps the
         ' texture dat's index.
@@ -300,13 +300,13 @@ ANOTHER2:
                 Exit Sub
             End If
 
-            If strTempDesc = "wall" Then
+            If TypeStr = "wall" Then
                 ' The cache name is the selected lstRecursive entry with ".jpg" appended, so an
                 ' entry must be selected (SelectedIndex not -1) when this runs.
                 Cache(lstRecursive.Items(lstRecursive.SelectedIndex) & ".jpg", "LoadWall", , lstDatFileNames.Items(DatFilePos))
-            ElseIf strTempDesc = "floor" Then
+            ElseIf TypeStr = "floor" Then
                 Cache(lstRecursive.Items(lstRecursive.SelectedIndex) & ".jpg", "LoadFloor", , lstDatFileNames.Items(DatFilePos))
-            ElseIf strTempDesc = "terrainPaint" Then
+            ElseIf TypeStr = "terrainPaint" Then
 
                 Cache(lstRecursive.Items(lstRecursive.SelectedIndex) & ".jpg", "LoadPaint", , lstDatFileNames.Items(DatFilePos))
 
@@ -316,7 +316,7 @@ ANOTHER2:
         End If
 
         DatFilePos += 1
-        GoTo ANOTHER2
+        GoTo NextTextureDat
 
     End Sub
     Private Sub cmdAboutWTF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAboutWTF.Click
@@ -325,13 +325,13 @@ ANOTHER2:
     End Sub
     ''' <summary>
     ''' Dumps every resource whose entry in lstResources equals "6C274A1C", not just the first.
-    ''' lstOffset, lstSize and lstGroups are read at the same index, so they must be at least as
-    ''' long as lstResources. Instance is the 1-based list position, so the third entry gives 3.
+    ''' lstOffset and lstSize are read at the same index, so they must be at least as long as
+    ''' lstResources. ResourceNumber is the 1-based list position, so the third entry gives 3.
     ''' </summary>
     Public Sub HandleTXTR(ByVal PackagePath As String, Optional ByVal Action As Long = -1)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Instance As Long
+        Dim ResourceNumber As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -343,9 +343,9 @@ ANOTHER2:
             If strSearch = lstResources.Items(Count) Then
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Instance = Count + 1
+                ResourceNumber = Count + 1
 
-                DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
+                DumpResourceData(PackagePath, Offset, ResourceNumber, Size, strSearch)
                 Count = Count + 1
             Else
                 Count = Count + 1
@@ -358,7 +358,7 @@ ANOTHER2:
     Public Sub HandleMATD(ByVal PackagePath As String, Optional ByVal Action As Long = -1)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Instance As Long
+        Dim ResourceNumber As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -370,9 +370,9 @@ ANOTHER2:
             If strSearch = lstResources.Items(Count) Then
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Instance = Count + 1
+                ResourceNumber = Count + 1
 
-                DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
+                DumpResourceData(PackagePath, Offset, ResourceNumber, Size, strSearch)
                 Count = Count + 1
             Else
                 Count = Count + 1
@@ -386,7 +386,7 @@ ANOTHER2:
     Public Sub HandleSTRFile(ByVal PackagePath As String)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Instance As Long
+        Dim ResourceNumber As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -398,9 +398,9 @@ ANOTHER2:
             If strSearch = lstResources.Items(Count) Then
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Instance = Count + 1
+                ResourceNumber = Count + 1
 
-                DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
+                DumpResourceData(PackagePath, Offset, ResourceNumber, Size, strSearch)
                 Count = Count + 1
             Else
                 Count = Count + 1
@@ -413,7 +413,7 @@ ANOTHER2:
     Public Sub HandleXOBJ(ByVal PackagePath As String, Optional ByVal Action As Long = -1)
         Dim Count As Integer
         Dim Total As Integer
-        Dim Instance As Long
+        Dim ResourceNumber As Long
         Dim Offset As Long
         Dim Size As Long
         Dim strSearch As String
@@ -425,9 +425,9 @@ ANOTHER2:
             If strSearch = lstResources.Items(Count) Then
                 Offset = lstOffset.Items(Count)
                 Size = lstSize.Items(Count)
-                Instance = Count + 1
+                ResourceNumber = Count + 1
 
-                DumpResourceData(PackagePath, Offset, Instance, Size, strSearch)
+                DumpResourceData(PackagePath, Offset, ResourceNumber, Size, strSearch)
                 Count = Count + 1
             Else
                 Count = Count + 1
@@ -436,15 +436,15 @@ ANOTHER2:
     End Sub
     Public Sub DecompressAllDats()
         Dim TotalItems, NextItem As Long
-        Dim fname22 As String
+        Dim DatName As String
 
         lstDatFileNames.Items.Clear()
         ' Dir returns names in directory order, so the dat list follows it, and so does which dat
         ' AnalyzeWallorFloor meets first.
-        fname22 = Dir(AppPath & "\*.dat", FileAttribute.Normal)
-        While fname22 <> System.String.Empty
-            lstDatFileNames.Items.Add(fname22)
-            fname22 = Dir() ' Next File
+        DatName = Dir(AppPath & "\*.dat", FileAttribute.Normal)
+        While DatName <> System.String.Empty
+            lstDatFileNames.Items.Add(DatName)
+            DatName = Dir() ' Next File
         End While
         ''''''''''''''''''''''''''''''''''''
         ''TOTAL NUMBER OF DAT'S!!!!!!!!!!!!!
@@ -618,11 +618,11 @@ CacheError:
     End Sub
 
     Private Sub cmdDeleteWTF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDeleteWTF.Click
-        Dim strMsgBox As Long
-        strMsgBox = MsgBox(Language.DeleteMessage & vbCrLf & vbCrLf & txtPackagePath.Text, MsgBoxStyle.ApplicationModal + _
+        Dim Answer As Long
+        Answer = MsgBox(Language.DeleteMessage & vbCrLf & vbCrLf & txtPackagePath.Text, MsgBoxStyle.ApplicationModal + _
         MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, "Are You Sure?")
 
-        If strMsgBox = MsgBoxResult.Yes Then
+        If Answer = MsgBoxResult.Yes Then
             ' The package is deleted first; if Kill throws, the cache entry and form state stay as
             ' they were.
             Kill(txtPackagePath.Text)

@@ -33,10 +33,10 @@ Partial Friend Class frmMain
 
         If lstRecursive.Items.Count <> 0 Then
 
-            Dim msgboxvar As Long
-            msgboxvar = MsgBox("WARNING! While pre-generating the cache will GREATLY improve the performance of the program it is BEST if you leave it generate the cache while you are not going to be using the program, ESPECIALLY if you have a LARGE amount of walls, floors, and terrain paints. Therefore, it is reccommended that you let it generate the cache at a time when you won't be using the computer, such as while you are at work, school, or sleeping." & Environment.NewLine & Environment.NewLine & "Are you sure you wish to continue with generating the cache?", MsgBoxStyle.YesNo, "Are You Sure?")
+            Dim Answer As Long
+            Answer = MsgBox("WARNING! While pre-generating the cache will GREATLY improve the performance of the program it is BEST if you leave it generate the cache while you are not going to be using the program, ESPECIALLY if you have a LARGE amount of walls, floors, and terrain paints. Therefore, it is reccommended that you let it generate the cache at a time when you won't be using the computer, such as while you are at work, school, or sleeping." & Environment.NewLine & Environment.NewLine & "Are you sure you wish to continue with generating the cache?", MsgBoxStyle.YesNo, "Are You Sure?")
 
-            If msgboxvar = MsgBoxResult.Yes Then
+            If Answer = MsgBoxResult.Yes Then
                 Dim Counter As Long
                 Counter = 0
 
@@ -101,11 +101,11 @@ Partial Friend Class frmMain
 
         If lstRecursive.Items.Count <> 0 Then
 
-            Dim msgboxvar As Long
+            Dim Answer As Long
             ' Don't ask the user if they want to continue if it can't continue...
-            msgboxvar = MsgBox("Renaming may take a while (though not as long as generating cache), especially if you have a large amount of downloads. Do you want to continue and perform the batch renaming operation now?", MsgBoxStyle.YesNo, "Are You Sure?")
+            Answer = MsgBox("Renaming may take a while (though not as long as generating cache), especially if you have a large amount of downloads. Do you want to continue and perform the batch renaming operation now?", MsgBoxStyle.YesNo, "Are You Sure?")
 
-            If msgboxvar = MsgBoxResult.Yes Then
+            If Answer = MsgBoxResult.Yes Then
                 Dim Counter As Long
                 Counter = 0
 

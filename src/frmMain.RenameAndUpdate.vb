@@ -319,12 +319,12 @@ LoopStart:
         ElseIf Len(ByteStr3) = 1 Then
             ByteStr3 = "0" & ByteStr3
         End If
-        Dim InstanceStr As String = ByteStr1 & ByteStr2 & ByteStr3
+        Dim SizeStr As String = ByteStr1 & ByteStr2 & ByteStr3
         FileClose(1)
-        ' Fill returns its result in TempStr, not in InstanceStr. That result is split into four
+        ' Fill returns its result in TempStr, not in SizeStr. That result is split into four
         ' bytes below, so it must be eight hex digits long.
-        Call Fill(InstanceStr, 3)
-        InstanceStr = TempStr
+        Call Fill(SizeStr, 3)
+        SizeStr = TempStr
 
         TGIOffset = 1
 
@@ -444,27 +444,27 @@ LoopStart:
         FilePut(1, SplitByte, TGIOffset)
         TGIOffset = TGIOffset + 1
 
-        SplitString = InstanceStr
+        SplitString = SizeStr
         SplitString = VB.Left(SplitString, 2)
         SplitByte = CByte("&H" & SplitString)
         FilePut(1, SplitByte, TGIOffset)
         TGIOffset = TGIOffset + 1
 
-        SplitString = InstanceStr
+        SplitString = SizeStr
         SplitString = VB.Left(SplitString, 4)
         SplitString = VB.Right(SplitString, 2)
         SplitByte = CByte("&H" & SplitString)
         FilePut(1, SplitByte, TGIOffset)
         TGIOffset = TGIOffset + 1
 
-        SplitString = InstanceStr
+        SplitString = SizeStr
         SplitString = VB.Right(SplitString, 4)
         SplitString = VB.Left(SplitString, 2)
         SplitByte = CByte("&H" & SplitString)
         FilePut(1, SplitByte, TGIOffset)
         TGIOffset = TGIOffset + 1
 
-        SplitString = InstanceStr
+        SplitString = SizeStr
         SplitString = VB.Right(SplitString, 2)
         SplitByte = CByte("&H" & SplitString)
         FilePut(1, SplitByte, TGIOffset)
@@ -538,7 +538,7 @@ CheckStart:
         Const TGI As String = "7EDBCA4D"
 
         Dim x1 As Integer, x2 As Integer
-        Dim MyOffset As Long, MyGroup As Long, MySize As Long
+        Dim MyOffset As Long, ResourceNumber As Long, MySize As Long
 
         x2 = lstResources.Items.Count
 
@@ -548,10 +548,9 @@ CheckStart:
             If TGI = lstResources.Items.Item(x1) Then
                 MyOffset = lstOffset.Items.Item(x1)
                 MySize = lstSize.Items.Item(x1)
-                ' DumpResourceData receives the 1-based position of the resource, not the group
-                ' text.
-                MyGroup = x1 + 1
-                DumpResourceData(PackagePath, MyOffset, MyGroup, MySize, TGI)
+                ' DumpResourceData receives the 1-based position of the resource.
+                ResourceNumber = x1 + 1
+                DumpResourceData(PackagePath, MyOffset, ResourceNumber, MySize, TGI)
 
                 x1 = x1 + 1
             Else
